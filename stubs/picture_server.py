@@ -1,0 +1,14 @@
+# Replacement for the picture server: serves the picture of the day, read anew from a file.
+import sys
+from http.server import HTTPServer, SimpleHTTPRequestHandler
+from urllib.parse import urlsplit
+
+
+class Handler(SimpleHTTPRequestHandler):
+    def translate_path(self, path):
+        return sys.argv[2] if urlsplit(path).path == "/PictureOfTheDay/" else ""
+
+
+server = HTTPServer(("127.0.0.1", int(sys.argv[1])), Handler)
+print(server.server_port, flush=True)
+server.serve_forever()
