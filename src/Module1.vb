@@ -19,8 +19,11 @@ Module Module1
         ' untouched.
         Dim resp As HttpWebResponse = rQ.GetResponse()
         Dim s As Stream = resp.GetResponseStream()
+        Dim buf As New MemoryStream()
+        s.CopyTo(buf)
+        resp.Close()
         Using wrt As Stream = File.Create("PictureOfTheDay.jpg")
-            s.CopyTo(wrt)
+            buf.WriteTo(wrt)
         End Using
         ' The wallpaper call needs an absolute path, and the relative name resolves against the
         ' current working directory. UPDATEINIFILE keeps the setting across logons, and

@@ -1,12 +1,11 @@
-# Replacement for the picture server: serves the picture of the day, read anew from a file.
+# Stand-in for the picture server: serves the picture of the day from a file.
 import sys
 from http.server import HTTPServer, SimpleHTTPRequestHandler
-from urllib.parse import urlsplit
 
 
 class Handler(SimpleHTTPRequestHandler):
     def translate_path(self, path):
-        return sys.argv[2] if urlsplit(path).path == "/PictureOfTheDay/" else ""
+        return sys.argv[2] if path.endswith("/PictureOfTheDay/") else ""
 
 
 server = HTTPServer(("127.0.0.1", int(sys.argv[1])), Handler)
