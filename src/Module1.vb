@@ -14,10 +14,10 @@ Module Module1
     Sub Main()
         'Tải file từ server và lưu với tên PictureOfTheDay
         Dim address As String = "http://pictures.example/PictureOfTheDay/"
-        Dim rQ As WebRequest = WebRequest.Create(address)
+        Dim req As WebRequest = WebRequest.Create(address)
         ' An error status throws here, before the file is opened, so an earlier picture stays
         ' untouched.
-        Dim resp As HttpWebResponse = rQ.GetResponse()
+        Dim resp As HttpWebResponse = req.GetResponse()
         Dim s As Stream = resp.GetResponseStream()
         Dim buf As New MemoryStream()
         s.CopyTo(buf)
